@@ -1,0 +1,43 @@
+using System;
+using System.ComponentModel;
+using System.Web;
+using System.Web.SessionState;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using System.Web.UI.HtmlControls;
+
+namespace SampleProjectCSharp
+{
+	/// <summary>
+	/// Summary description for WebForm1.
+	/// </summary>
+	public class WebForm1 : System.Web.UI.Page
+	{
+		/// <summary>
+		/// Entry page that only sends the browser to the product list. Redirect ends the current
+		/// response, so nothing after it runs.
+		/// </summary>
+		private void Page_Load(object sender, System.EventArgs e)
+		{
+			Response.Redirect("product.aspx");
+		}
+
+		protected override void OnInit(EventArgs e)
+		{
+			//
+			// CODEGEN: This call is required by the ASP.NET Web Form Designer.
+			//
+			InitializeComponent();
+			base.OnInit(e);
+		}
+		
+		/// <summary>
+		/// Required method for Designer support - do not modify
+		/// the contents of this method with the code editor.
+		/// </summary>
+		private void InitializeComponent()
+		{    
+			this.Load += new System.EventHandler(this.Page_Load);
+		}
+	}
+}
