@@ -130,8 +130,8 @@ namespace SampleProjectCSharp
 			{
 				// Setting the opener's hiddenRefresh to 1 makes its Page_Load rebind the list on
 				// the submit that follows.
-				Response.Write("<script>window.opener.document.forms(0).hiddenRefresh.value = '1';</script>");
-				Response.Write("<script>window.opener.document.forms(0).submit(); window.close();</script>");
+				Response.Write("<script>window.opener.document.forms[0].hiddenRefresh.value = '1';</script>");
+				Response.Write("<script>window.opener.document.forms[0].submit(); window.close();</script>");
 			}
 		}
 	}
