@@ -40,7 +40,7 @@ namespace SampleProjectCSharp.Tests
 			for (int i = 0; i < 11; i++)
 				await SitePage.Save("product2.aspx", SitePage.Unique("Paging"));
 			var second = (await (await SitePage.Get("product.aspx")).Next())!;
-			Assert.Equal("11", Regex.Match(second.Html, "<tr>\\s*<td>(\\d+)</td>").Groups[1].Value);
+			Assert.Equal("11", second.FirstRow);
 		}
 
 		[Fact]

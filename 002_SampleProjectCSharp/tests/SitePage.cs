@@ -1,5 +1,6 @@
 using System.Net;
 using System.Text.RegularExpressions;
+using Xunit;
 
 namespace SampleProjectCSharp.Tests
 {
@@ -44,8 +45,17 @@ namespace SampleProjectCSharp.Tests
 		public async Task<SitePage?> Next()
 		{
 			var next = Regex.Match(Html, "__doPostBack\\(&#39;([^&]+)&#39;,&#39;&#39;\\)\">&gt;");
-			return next.Success ? await PostBack(next.Groups[1].Value) : null;
+			if (!next.Success)
+				return null;
+			var page = await PostBack(next.Groups[1].Value);
+			Assert.NotEqual(FirstRow, page.FirstRow);
+			return page;
 		}
+
+		/// <summary>
+		/// The row number of the first product row on this list page.
+		/// </summary>
+		public string FirstRow => Regex.Match(Html, "<tr>\\s*<td>(\\d+)</td>").Groups[1].Value;
 
 		/// <summary>
 		/// The list page that shows the text, paging forward from the first; null when none does.
