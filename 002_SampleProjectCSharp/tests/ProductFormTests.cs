@@ -24,7 +24,7 @@ namespace SampleProjectCSharp.Tests
 		public async Task EditShowsTheStoredValuesAndSavesChanges()
 		{
 			var name = SitePage.Unique("Edit");
-			var id = await SitePage.NewProduct(name, discontinued: true);
+			var (id, _) = await SitePage.NewProduct(name, discontinued: true);
 			var form = (await SitePage.Get("product2.aspx?product=" + id)).Html;
 			Assert.Contains("Product - EDIT", form);
 			Assert.Contains("value=\"" + name + "\" name=\"txtProductName\"", form);

@@ -23,8 +23,7 @@ namespace SampleProjectCSharp.Tests
 		public async Task ListNumbersRowsAndLinksEditAndDelete()
 		{
 			var name = SitePage.Unique("List");
-			var id = await SitePage.NewProduct(name);
-			var page = (await SitePage.ListPageWith(">" + name + "<"))!;
+			var (id, page) = await SitePage.NewProduct(name);
 			var numbers = Regex.Matches(page.Html, "<tr>\\s*<td>(\\d+)</td>").Select(m => int.Parse(m.Groups[1].Value)).ToList();
 			Assert.Equal(1, numbers[0] % 10);
 			Assert.Equal(Enumerable.Range(numbers[0], numbers.Count), numbers);
@@ -47,8 +46,7 @@ namespace SampleProjectCSharp.Tests
 		public async Task DeleteRemovesTheProductFromTheReboundList()
 		{
 			var name = SitePage.Unique("Delete");
-			await SitePage.NewProduct(name);
-			var page = (await SitePage.ListPageWith(">" + name + "<"))!;
+			var (_, page) = await SitePage.NewProduct(name);
 			var target = Regex.Match(page.Cells(">" + name + "<")[11], "__doPostBack\\(&#39;([^&]+)&#39;").Groups[1].Value;
 			Assert.DoesNotContain(name, (await page.PostBack(target)).Html);
 			Assert.Null(await SitePage.ListPageWith(name));
@@ -58,8 +56,7 @@ namespace SampleProjectCSharp.Tests
 		public async Task RefreshFlagRebindsTheList()
 		{
 			var name = SitePage.Unique("Refresh");
-			var id = await SitePage.NewProduct(name);
-			var page = (await SitePage.ListPageWith(">" + name + "<"))!;
+			var (id, page) = await SitePage.NewProduct(name);
 			var renamed = SitePage.Unique("Renamed");
 			await SitePage.Save("product2.aspx?product=" + id, renamed);
 			Assert.Contains(name, (await page.Post(new() { ["hiddenRefresh"] = "0" })).Html);

@@ -80,12 +80,13 @@ namespace SampleProjectCSharp.Tests
 		}
 
 		/// <summary>
-		/// Adds a product of that name through the popup and gives the ID the list shows for it.
+		/// Adds a product of that name through the popup; gives the ID and the list page it shows on.
 		/// </summary>
-		public static async Task<int> NewProduct(string name, bool discontinued = false)
+		public static async Task<(int, SitePage)> NewProduct(string name, bool discontinued = false)
 		{
 			await Save("product2.aspx", name, discontinued: discontinued);
-			return int.Parse(Regex.Match((await ListPageWith(">" + name + "<"))!.Cells(">" + name + "<")[1], "\\d+").Value);
+			var page = (await ListPageWith(">" + name + "<"))!;
+			return (int.Parse(Regex.Match(page.Cells(">" + name + "<")[1], "\\d+").Value), page);
 		}
 
 		/// <summary>
