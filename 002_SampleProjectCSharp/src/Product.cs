@@ -86,16 +86,15 @@ public class Product
 	/// </summary>
 	public bool Save()
 	{
-		return Execute("INSERT INTO Products (ProductName, SupplierID, CategoryID, QuantityPerUnit, UnitPrice, ReorderLevel, Discontinued) VALUES (@ProductName, @SupplierID, @CategoryID, @QuantityPerUnit, @UnitPrice, @ReorderLevel, @Discontinued)");
+		return Execute("INSERT INTO Products (ProductName, SupplierID, CategoryID, QuantityPerUnit, UnitPrice, UnitsInStock, UnitsOnOrder, ReorderLevel, Discontinued) VALUES (@ProductName, @SupplierID, @CategoryID, @QuantityPerUnit, @UnitPrice, @UnitsInStock, @UnitsOnOrder, @ReorderLevel, @Discontinued)");
 	}
 
 	/// <summary>
-	/// Updates the product with this ProductID; true when a row changed. The stock figures,
-	/// which the form does not read back, are kept.
+	/// Updates the product with this ProductID; true when a row changed.
 	/// </summary>
 	public bool Update()
 	{
-		return Execute("UPDATE Products SET ProductName = @ProductName, SupplierID = @SupplierID, CategoryID = @CategoryID, QuantityPerUnit = @QuantityPerUnit, UnitPrice = @UnitPrice, ReorderLevel = @ReorderLevel, Discontinued = @Discontinued WHERE ProductID = @ProductID");
+		return Execute("UPDATE Products SET ProductName = @ProductName, SupplierID = @SupplierID, CategoryID = @CategoryID, QuantityPerUnit = @QuantityPerUnit, UnitPrice = @UnitPrice, UnitsInStock = @UnitsInStock, UnitsOnOrder = @UnitsOnOrder, ReorderLevel = @ReorderLevel, Discontinued = @Discontinued WHERE ProductID = @ProductID");
 	}
 
 	private bool Execute(string sql)
@@ -109,6 +108,8 @@ public class Product
 			cmd.Parameters.AddWithValue("CategoryID", CategoryID);
 			cmd.Parameters.AddWithValue("QuantityPerUnit", QuantityPerUnit);
 			cmd.Parameters.AddWithValue("UnitPrice", UnitPrice);
+			cmd.Parameters.AddWithValue("UnitsInStock", UnitsInStock);
+			cmd.Parameters.AddWithValue("UnitsOnOrder", UnitsOnOrder);
 			cmd.Parameters.AddWithValue("ReorderLevel", ReorderLevel);
 			cmd.Parameters.AddWithValue("Discontinued", Discontinued);
 			cn.Open();

@@ -101,14 +101,16 @@ namespace SampleProjectCSharp
 		{
 			Product o = new Product();
 			o.ProductName = txtProductName.Text;
-			// Convert.ToInt32 throws on empty or non-numeric text. Price and reorder level use Val
-			// instead, which reads only the leading number, e.g. "12abc" gives 12, and text with
-			// no leading number gives 0.
+			// Convert.ToInt32 throws on empty or non-numeric text. Price, stock figures and reorder
+			// level use Val instead, which reads only the leading number, e.g. "12abc" gives 12, and
+			// text with no leading number gives 0.
 			o.SupplierID = Convert.ToInt32(txtSupplierID.Text);
 			o.CategoryID = Convert.ToInt32(txtCategoryID.Text);
 			o.QuantityPerUnit = txtQtyPerUnit.Text;
 			o.UnitPrice = Convert.ToDecimal(Conversion.Val(txtUnitPrice.Text));
-			// The cast drops any fraction, e.g. 7.9 gives 7.
+			// The casts drop any fraction, e.g. 7.9 gives 7.
+			o.UnitsInStock = (short)Conversion.Val(txtOnHand.Text);
+			o.UnitsOnOrder = (short)Conversion.Val(txtOnOrder.Text);
 			o.ReorderLevel = (short)Conversion.Val(txtReOrderLevel.Text);
 			o.Discontinued = chkDiscontinued.Checked;
 

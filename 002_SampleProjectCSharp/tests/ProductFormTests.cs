@@ -29,12 +29,15 @@ namespace SampleProjectCSharp.Tests
 			Assert.Contains("Product - EDIT", form);
 			Assert.Contains("value=\"" + name + "\" name=\"txtProductName\"", form);
 			Assert.Contains("value=\"1 box\" name=\"txtQtyPerUnit\"", form);
+			Assert.Contains("value=\"5\" name=\"txtOnHand\"", form);
 			Assert.Contains("type=\"checkbox\" checked=\"checked\"", form);
 			var renamed = SitePage.Unique("Edited");
-			Assert.Contains(Refresh, (await SitePage.Save("product2.aspx?product=" + id, renamed, unitPrice: "3")).Html);
+			Assert.Contains(Refresh, (await SitePage.Save("product2.aspx?product=" + id, renamed, unitPrice: "3", onHand: "8")).Html);
 			var cells = (await SitePage.ListPageWith(">" + renamed + "<"))!.Cells(">" + renamed + "<");
 			Assert.Equal("<td>" + id + "</td>", cells[1]);
 			Assert.Equal("<td>3.0000</td>", cells[6]);
+			Assert.Equal("<td>8</td>", cells[7]);
+			Assert.Equal("<td>6</td>", cells[8]);
 		}
 
 		[Fact]

@@ -71,9 +71,9 @@ namespace SampleProjectCSharp.Tests
 		/// <summary>
 		/// Saves the popup form, new or for the product given, with the fields given.
 		/// </summary>
-		public static async Task<SitePage> Save(string url, string name, string supplierID = "1", string unitPrice = "1", string reorderLevel = "0", bool discontinued = false)
+		public static async Task<SitePage> Save(string url, string name, string supplierID = "1", string unitPrice = "1", string onHand = "5", string reorderLevel = "0", bool discontinued = false)
 		{
-			var fields = new Dictionary<string, string> { ["txtProductName"] = name, ["txtSupplierID"] = supplierID, ["txtCategoryID"] = "2", ["txtQtyPerUnit"] = "1 box", ["txtUnitPrice"] = unitPrice, ["txtReOrderLevel"] = reorderLevel, ["btnSave"] = "Save" };
+			var fields = new Dictionary<string, string> { ["txtProductName"] = name, ["txtSupplierID"] = supplierID, ["txtCategoryID"] = "2", ["txtQtyPerUnit"] = "1 box", ["txtUnitPrice"] = unitPrice, ["txtOnHand"] = onHand, ["txtOnOrder"] = "6", ["txtReOrderLevel"] = reorderLevel, ["btnSave"] = "Save" };
 			if (discontinued)
 				fields["chkDiscontinued"] = "on";
 			return await (await Get(url)).Post(fields);
